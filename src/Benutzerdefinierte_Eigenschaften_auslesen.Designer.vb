@@ -42,6 +42,7 @@ Partial Class Benutzerdefinierte_Eigenschaften_auslesen
     'DataGridView1
     '
     resources.ApplyResources(Me.DataGridView1, "DataGridView1")
+    Me.DataGridView1.AllowUserToAddRows = False
     Me.DataGridView1.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
     Me.DataGridView1.Name = "DataGridView1"
     Me.DataGridView1.RowTemplate.Height = 24
