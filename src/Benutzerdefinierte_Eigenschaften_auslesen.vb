@@ -69,6 +69,7 @@ Public Class Benutzerdefinierte_Eigenschaften_auslesen
           oDocProperties = Nothing
           oOpenDocuments = Nothing
           oDocument = Nothing
+          Runtime.InteropServices.Marshal.ReleaseComObject(oApplication)
           oApplication = Nothing
 
       Case SolidEdgeFramework.DocumentTypeConstants.igPartDocument

@@ -75,6 +75,7 @@ Public Class FormTests
     Assert.Equal(4, CType(Grid.DataSource, DataTable).Rows.Count)
     Assert.False(Closed)
     Assert.Equal({Copyright}, Messages)
+    Assert.Equal(0, Runtime.InteropServices.Marshal.ReleaseComObject(Runtime.InteropServices.Marshal.GetActiveObject("SolidEdge.Application")))
   End Sub
 
   <Fact>
