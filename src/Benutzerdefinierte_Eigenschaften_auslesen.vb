@@ -16,7 +16,7 @@ Public Class Benutzerdefinierte_Eigenschaften_auslesen
     Dim oDocProperties As SolidEdgeFramework.PropertySets = Nothing
     Dim oDocProperty As SolidEdgeFramework.Properties = Nothing
     Dim oProperty As Object = Nothing
-    Dim i, yAZ As Integer
+    Dim i, j As Integer
 
     Dim t As New DataTable("Daten")
     t.Columns.Add("Bezeichnung")
@@ -53,13 +53,13 @@ Public Class Benutzerdefinierte_Eigenschaften_auslesen
             ' Only the set named "Custom" goes into the table; all other sets are skipped.
             If oDocProperty.Name = "Custom" Then
 
-              For yAZ = 1 To oDocProperty.Count
-                oProperty = oDocProperty.Item(yAZ)
+              For j = 1 To oDocProperty.Count
+                oProperty = oDocProperty.Item(j)
                 Dim r As DataRow = t.NewRow()
-                r("Bezeichnung") = oDocProperty.Item(yAZ).Name
-                r("Wert") = oDocProperty.Item(yAZ).Value
+                r("Bezeichnung") = oDocProperty.Item(j).Name
+                r("Wert") = oDocProperty.Item(j).Value
                 t.Rows.Add(r)
-              Next yAZ
+              Next j
             End If
           Next i
 
