@@ -56,8 +56,8 @@ Public Class Benutzerdefinierte_Eigenschaften_auslesen
               For j = 1 To oDocProperty.Count
                 oProperty = oDocProperty.Item(j)
                 Dim r As DataRow = t.NewRow()
-                r("Bezeichnung") = oDocProperty.Item(j).Name
-                r("Wert") = oDocProperty.Item(j).Value
+                r("Bezeichnung") = oProperty.Name
+                r("Wert") = oProperty.Value
                 t.Rows.Add(r)
               Next j
             End If
