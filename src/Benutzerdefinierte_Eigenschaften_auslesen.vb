@@ -129,7 +129,7 @@ Public Class Benutzerdefinierte_Eigenschaften_auslesen
     MsgBox("(c) 2016 Max Mustermann! Kontakt: max.mustermann@mail.example")
   End Sub
 
-  Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+  Sub Benutzerdefinierte_Eigenschaften_auslesen_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
   End Sub
 End Class
